@@ -4,8 +4,8 @@ Imports Microsoft.Office.Interop
 Public Class FrmLogin
     Private cWebservice As New ClsWebservice
     Private lstWebsystemer As New List(Of ClsWebsystem)
-    Const httpServerURLDrift As String = "https://secure.webdata.example"
-    Const httpServerURLTest As String = "https://testsecure.webdata.example"
+    Private ReadOnly httpServerURLDrift As String = My.Settings.httpServerURLDrift
+    Private ReadOnly httpServerURLTest As String = My.Settings.httpServerURLTest
     Const brugerKonfigurationFilnavn As String = "NormezoWebDataBrugerKonfig.txt"
     ''' <summary>
     ''' Set only on a successful login. FrmLogin_Shown uses it to decide whether the previous

@@ -1,0 +1,3 @@
+Public Class FrmVisXML
+
+End Class
