@@ -7,10 +7,18 @@ Public Class HentTest
     Sub Hent_i_aktivt_ark_med_talformater()
         Dim addIn As ThisAddIn = NyAddIn()
         Dim ark As Excel.Worksheet = addIn.Application.ActiveSheet
+        Dim trin As String() = Nothing
         ark.Range("F9").Value = New Object(,) {{"gammelt"}}
         Koer(AddressOf addIn.HentDataudtraek, LogPaa(), Vaelg("Posteringer"),
              Oversigt(Sub(o) o.grpDataudtraekParametre.Controls.OfType(Of NumericUpDown).Single().Value = 2023),
-             Hent(), Svar("Yes"), Svar(), Luk())
+             Hent(), Svar("Yes"),
+             Function()
+                 Dim d As FrmDownloadXMLData = Application.OpenForms.OfType(Of FrmDownloadXMLData).FirstOrDefault()
+                 If d Is Nothing OrElse d.lblImporterXML.Text <> "Udført" Then Return False
+                 trin = {d.lblDanUdtraekPaaServer.Text, d.lblDownloadUdtraek.Text}
+                 Return True
+             End Function, Svar(), Luk())
+        Assert.Equal({"Udført", "Udført"}, trin)
         Assert.Equal({"Bekræft overskrivning: Eksisterende data i det aktive ark vil blive overskrevet" & vbCrLf & vbCrLf & "Vil du fortsætte?",
                       "Information: 1 linje(r) er blevet importeret"}, Beskeder)
         Assert.Equal({"Konto", "Tekst", "Bogført", "Beløb"}, {Celle(addIn, "A1"), Celle(addIn, "B1"), Celle(addIn, "C1"), Celle(addIn, "D1")})
