@@ -26,6 +26,7 @@ Public Class Server
 
     Public Sub Dispose() Implements IDisposable.Dispose
         proces.Kill()
+        My.Computer.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Office\Excel\Addins").DeleteValue("DravoVo_TEST", False)
     End Sub
 End Class
 
