@@ -17,6 +17,8 @@ Public Class ThisAddIn
 
     ' Formål: Add-in'ens knap - login og oversigt over dataudtræk
     Public Sub HentDataudtraek()
+        ' Dialogen genbruges: svaret fra sidste login nulstilles, så en lukket dialog ikke giver OK
+        frmLoginDialog.DialogResult = DialogResult.None
         If frmLoginDialog.ShowDialog() = DialogResult.OK Then
             Dim dataudtraekOversigt As New FrmDataudtraekOversigt
             dataudtraekOversigt.Init()

@@ -110,10 +110,18 @@ Public Class LoginTest
         Process.Start("chmod", "+x " & browser).WaitForExit()
         IO.File.Delete("opdateringsside.aabnet")
         Dim addIn As ThisAddIn = NyAddIn()
+        Koer(AddressOf addIn.HentDataudtraek, LogPaa(), Luk())
+        ' Knappen igen efter et login: lukkes dialogen med versionslabelen, vises ingen oversigt
+        Dim oversigtVist As Boolean
+        Dim vagt As New Timer With {.Interval = 100}
+        AddHandler vagt.Tick, Sub() oversigtVist = oversigtVist Or Application.OpenForms.OfType(Of FrmDataudtraekOversigt).Any()
+        vagt.Start()
         Koer(AddressOf addIn.HentDataudtraek, Paa(Of FrmLogin)(Sub(f) Udloes(f.lblVersion, "OnClick", EventArgs.Empty)))
+        vagt.Stop()
         Threading.Thread.Sleep(500)
         Assert.True(IO.File.Exists("opdateringsside.aabnet"))
         Assert.False(addIn.frmLoginDialog.Visible)
+        Assert.False(oversigtVist)
     End Sub
 
 End Class
