@@ -275,6 +275,7 @@ Public Class FrmDataudtraekOversigt
                     downloadXMLData.Init(datasetURL, txtNytArkNavn.Text, txtExcelUdskiftDatoerFoerSkaeringsdato.Text)
                 Else
                     MsgBox("Du skal angive et navn for det nye ark", MsgBoxStyle.Information, "Information")
+                    Globals.ThisAddIn.Application.StatusBar = ""
                     Exit Sub
                 End If
 
@@ -288,12 +289,14 @@ Public Class FrmDataudtraekOversigt
                     ' Vis form til download
                     downloadXMLData.Init(datasetURL, Nothing, txtExcelUdskiftDatoerFoerSkaeringsdato.Text)
                 Else
+                    Globals.ThisAddIn.Application.StatusBar = ""
                     Exit Sub
                 End If
             End If
 
             ' Åbn form til download
             downloadXMLData.ShowDialog()
+            downloadXMLData.Dispose()
 
             ' Opdater status-bar
             Globals.ThisAddIn.Application.StatusBar = ""
@@ -558,6 +561,9 @@ Public Class FrmDataudtraekOversigt
     Private Sub NulstilParametreForm()
 
         ' Slet og refresh alle kontroller
+        For Each kontrol As Control In grpDataudtraekParametre.Controls.Cast(Of Control).ToList()
+            kontrol.Dispose()
+        Next
         grpDataudtraekParametre.Controls.Clear()
         ' Both are cleared together so DanParametreURL only sends the parameters of the current
         ' extract.

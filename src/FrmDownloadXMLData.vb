@@ -61,6 +61,10 @@ Public Class FrmDownloadXMLData
 
         Catch ex As Exception
             MsgBox(ex.Message)
+            ' Gives Excel back and closes the form without an import.
+            Globals.ThisAddIn.Application.Interactive = True
+            Globals.ThisAddIn.Application.Cursor = XlMousePointer.xlDefault
+            Me.Close()
             Exit Sub
         End Try
 
@@ -71,17 +75,30 @@ Public Class FrmDownloadXMLData
 
         pgbDownloadUdtraek.MarqueeAnimationSpeed = 25
 
-        Do
+        ' Read as UTF-8, like ClsWebservice. The reader joins the bytes of a character that is split
+        ' between two reads.
+        Dim srSvar As New IO.StreamReader(httpResp.GetResponseStream)
 
-            Dim minReadBuffer(25000) As Byte
-            iSize = httpResp.GetResponseStream.Read(minReadBuffer, 0, 25000)
-            If iSize > 0 Then
-                xmlData.Append(System.Text.Encoding.ASCII.GetString(minReadBuffer, 0, iSize))
-                pgbDownloadUdtraek.Text = xmlData.Length & " KB."
-                System.Windows.Forms.Application.DoEvents()
-            End If
+        Try
+            Do
 
-        Loop While iSize > 0
+                Dim minReadBuffer(25000) As Char
+                iSize = srSvar.Read(minReadBuffer, 0, 25000)
+                If iSize > 0 Then
+                    xmlData.Append(minReadBuffer, 0, iSize)
+                    pgbDownloadUdtraek.Text = xmlData.Length & " KB."
+                    System.Windows.Forms.Application.DoEvents()
+                End If
+
+            Loop While iSize > 0
+        Catch ex As Exception
+            MsgBox(ex.Message)
+            httpResp.Close()
+            Globals.ThisAddIn.Application.Interactive = True
+            Globals.ThisAddIn.Application.Cursor = XlMousePointer.xlDefault
+            Me.Close()
+            Exit Sub
+        End Try
 
         pgbDownloadUdtraek.MarqueeAnimationSpeed = 0
 

@@ -66,6 +66,7 @@ Public Class FrmLogin
                 End If
             End If
         Catch ex As Exception
+            If Not IsNothing(sr) Then sr.Close()
             MsgBox("Der opstod en fejl ved initialisering: " + ex.Message, MsgBoxStyle.Critical, "Fejl")
         End Try
     End Sub
@@ -129,11 +130,18 @@ Public Class FrmLogin
                 MsgBox("Vælg websystemet, som du vil logge på", MsgBoxStyle.Information, "Information")
             Else
                 ' Data til bruger
-                sw = New IO.StreamWriter(brugerKonfigurationFilnavn, False, System.Text.Encoding.Default)
-                ' Init reads this "[WEBSYSTEM]code" line back and strips the tag.
-                sw.WriteLine("[WEBSYSTEM]" & Me.cboSystem.SelectedValue)
-                sw.Flush()
-                sw.Close()
+                ' A system that can't be remembered is reported, and the login still goes on.
+                Try
+                    sw = New IO.StreamWriter(brugerKonfigurationFilnavn, False, System.Text.Encoding.Default)
+                    Using sw
+                        ' Init reads this "[WEBSYSTEM]code" line back and strips the tag.
+                        sw.WriteLine("[WEBSYSTEM]" & Me.cboSystem.SelectedValue)
+                        sw.Flush()
+                        sw.Close()
+                    End Using
+                Catch ex As Exception
+                    MsgBox("Websystemet kunne ikke huskes til næste gang: " + ex.Message, MsgBoxStyle.Information, "Information")
+                End Try
                 ' Udfør webservice query
                 Me.WSLogin(objSystem, Me.txtKontonr.Text, Me.txtBrugernavn.Text, Me.txtAdgangskode.Text)
             End If

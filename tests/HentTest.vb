@@ -31,11 +31,16 @@ Public Class HentTest
     <Fact>
     Sub Hent_i_nyt_ark_kraever_et_navn()
         Dim addIn As ThisAddIn = NyAddIn()
-        Koer(AddressOf addIn.HentDataudtraek, LogPaa(), Vaelg("Brugere"), Hent(nytArk:=""), Svar(), Hent(nytArk:="Brugere"), Svar(), Luk())
-        Assert.Equal({"Information: Du skal angive et navn for det nye ark", "Information: 2 linje(r) er blevet importeret"}, Beskeder)
-        Assert.Equal({"Ark1", "Brugere"}, addIn.Application.Worksheets.Select(Function(a) a.Name))
-        Assert.Equal("Brugere", addIn.Application.ActiveSheet.Name)
-        Assert.Equal({"søren å", "Søren Åberg"}, {Celle(addIn, "A3"), Celle(addIn, "B3")})
+        ' Et svar i UTF-8: æ, ø og å bevares
+        Dim utf8 As String = "<DATA><STATUS><CODE>OK</CODE></STATUS><STATISTIK><ANTAL_LINJER>1</ANTAL_LINJER></STATISTIK><LAYOUT><KOLONNER>" &
+                             "<KOLONNE><NAVN>Navn</NAVN><DATATYPE>TEKST</DATATYPE></KOLONNE></KOLONNER></LAYOUT><LINJE><NAVN>Søren Åberg</NAVN></LINJE></DATA>"
+        Koer(AddressOf addIn.HentDataudtraek, LogPaa(), Vaelg("Brugere"), Hent(nytArk:=""), Svar(), Hent(nytArk:="Brugere"), Svar(),
+             Oversigt(Sub(o) ClsKonstanter.sessionServerURL = Svarer(utf8)), Hent(nytArk:="Tegn"), Svar(), Luk())
+        Assert.Equal({"Information: Du skal angive et navn for det nye ark", "Information: 2 linje(r) er blevet importeret", "Information: 1 linje(r) er blevet importeret"}, Beskeder)
+        Assert.Equal({"Ark1", "Brugere", "Tegn"}, addIn.Application.Worksheets.Select(Function(a) a.Name))
+        Assert.Equal("Tegn", addIn.Application.ActiveSheet.Name)
+        Assert.Equal({"søren å", "Søren Åberg"}, {addIn.Application.Worksheets(1).Range("A3").Value, addIn.Application.Worksheets(1).Range("B3").Value})
+        Assert.Equal("Søren Åberg", Celle(addIn, "A2"))
     End Sub
 
     <Fact>
@@ -69,9 +74,18 @@ Public Class HentTest
     <Fact>
     Sub Serverens_fejlstatus_vises()
         Dim addIn As ThisAddIn = NyAddIn()
+        Dim frigivet As Boolean
+        ' Derefter kan serveren ikke nås: downloadvinduet lukkes, og Excel kan bruges igen
         Koer(AddressOf addIn.HentDataudtraek, LogPaa(), Vaelg("Brugere"),
-             Oversigt(Sub(o) ClsKonstanter.sessionSessionsnoegle = "udloebet"), Hent(), Svar("Yes"), Svar(), Luk())
+             Oversigt(Sub(o) ClsKonstanter.sessionSessionsnoegle = "udloebet"), Hent(), Svar("Yes"), Svar(),
+             Oversigt(Sub(o) ClsKonstanter.sessionServerURL = "http://localhost:1/bsk_xmldata"), Hent(), Svar("Yes"), Svar(),
+             Function()
+                 frigivet = addIn.Application.Interactive And addIn.Application.Cursor = Excel.XlMousePointer.xlDefault
+                 Return Not Application.OpenForms.OfType(Of FrmDownloadXMLData).Any()
+             End Function, Luk())
         Assert.Equal("Fejl: Der opstod en fejl ved hetning af dataudtræk" & vbCrLf & vbCrLf & "Ukendt sessionsnøgle - log på igen", Beskeder(1))
+        Assert.StartsWith("DravoVo: ", Beskeder(3))
+        Assert.True(frigivet)
     End Sub
 
     <Fact>

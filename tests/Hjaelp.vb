@@ -129,6 +129,22 @@ Module Hjaelp
         Return Oversigt(Sub(o) o.cmdLuk.PerformClick())
     End Function
 
+    ' Formål: Svarer én gang med et XML-svar i UTF-8, som stand-in-serveren ikke giver, og lukker
+    ' forbindelsen. Returnerer adressen, som sessionens serveradresse
+    Function Svarer(ByVal xml As String) As String
+        Dim lytter As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        lytter.Start()
+        Threading.Tasks.Task.Run(Sub()
+                                     Using klient As Net.Sockets.TcpClient = lytter.AcceptTcpClient()
+                                         klient.GetStream().Read(New Byte(4095) {}, 0, 4096)
+                                         Dim svar As Byte() = Text.Encoding.UTF8.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Connection: close" & vbCrLf & vbCrLf & xml)
+                                         klient.GetStream().Write(svar, 0, svar.Length)
+                                     End Using
+                                     lytter.Stop()
+                                 End Sub)
+        Return "http://localhost:" & DirectCast(lytter.LocalEndpoint, Net.IPEndPoint).Port & "/bsk_xmldata"
+    End Function
+
     ' Formål: Cellens værdi i det aktive ark, som "B2"
     Function Celle(ByVal addIn As ThisAddIn, ByVal adresse As String) As Object
         Return addIn.Application.ActiveSheet.Range(adresse).Value

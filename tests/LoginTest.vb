@@ -36,6 +36,15 @@ Public Class LoginTest
         Assert.Equal("http://localhost:8089/bsk_xmldata", ClsKonstanter.sessionServerURL)
         Assert.Equal("[WEBSYSTEM]BSK", IO.File.ReadAllText("NormezoWebDataBrugerKonfig.txt").Trim())
         Assert.Equal(3, grupper)
+        ' Kan websystemet ikke huskes, får brugeren besked og logges på alligevel
+        IO.File.Delete("NormezoWebDataBrugerKonfig.txt")
+        IO.Directory.CreateDirectory("NormezoWebDataBrugerKonfig.txt")
+        Try
+            Koer(AddressOf addIn.HentDataudtraek, LogPaa(), Svar(), Luk())
+        Finally
+            IO.Directory.Delete("NormezoWebDataBrugerKonfig.txt")
+        End Try
+        Assert.StartsWith("Information: Websystemet kunne ikke huskes til næste gang: ", Beskeder.Single())
     End Sub
 
     <Fact>
