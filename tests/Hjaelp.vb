@@ -130,7 +130,7 @@ Module Hjaelp
     End Function
 
     ' Formål: Svarer én gang med et XML-svar i UTF-8, som stand-in-serveren ikke giver, og lukker
-    ' forbindelsen. Returnerer adressen, som sessionens serveradresse
+    ' forbindelsen. Returnerer adressen, som testen bruger som sessionens serveradresse
     Function Svarer(ByVal xml As String) As String
         Dim lytter As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         lytter.Start()
